@@ -1,7 +1,7 @@
 Imports GalmelioServices.GLOBAL_.MFA
-Imports MilaLia.Core.Web
+Imports GalmelioMais.Core.Web
 Imports System.Web.Security
-Imports MilaLia.Utilizadores
+Imports GalmelioServices
 
 Partial Public Class ValidateOTC
     Inherits FormBase
@@ -90,7 +90,7 @@ Partial Public Class ValidateOTC
             End If
 
             ' Buscar email do utilizador via Membership
-            Dim user As MembershipUser = Utilizadores.GalmelioMembership.GetUser(_idUtilizador)
+            Dim user As MembershipUser = GalmelioMembership.GetUser(_idUtilizador)
             Dim email As String = If(user IsNot Nothing, user.Email, Nothing)
             If String.IsNullOrWhiteSpace(email) Then
                 MyMsg.W("Não existe email associado a este utilizador." & vbCrLf &
