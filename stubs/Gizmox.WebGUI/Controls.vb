@@ -160,11 +160,9 @@ Namespace Gizmox.WebGUI.Forms
         End Sub
 
         ''' <summary>As the web grid posts a check box at once, its value is committed on the click.</summary>
-        Protected Overrides Sub OnCurrentCellDirtyStateChanged(e As EventArgs)
-            MyBase.OnCurrentCellDirtyStateChanged(e)
-            If IsCurrentCellDirty AndAlso TypeOf CurrentCell Is SWF.DataGridViewCheckBoxCell Then
-                CommitEdit(SWF.DataGridViewDataErrorContexts.Commit)
-            End If
+        Protected Overrides Sub OnCellMouseUp(e As SWF.DataGridViewCellMouseEventArgs)
+            MyBase.OnCellMouseUp(e)
+            If TypeOf CurrentCell Is SWF.DataGridViewCheckBoxCell Then CommitEdit(SWF.DataGridViewDataErrorContexts.Commit)
         End Sub
     End Class
 
