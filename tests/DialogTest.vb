@@ -1,8 +1,6 @@
-Imports System.Configuration
 Imports System.Reflection
 Imports System.Text.RegularExpressions
 Imports System.Windows.Forms
-Imports Npgsql
 Imports OtpNet
 
 ''' <summary>
@@ -80,15 +78,7 @@ Public MustInherit Class DialogTest
     End Function
 
     Protected Shared Function Sql(query As String, ParamArray values As Object()) As Object
-        Using conn As New NpgsqlConnection(ConfigurationManager.ConnectionStrings("Galmelio").ConnectionString)
-            conn.Open()
-            Using cmd As New NpgsqlCommand(query, conn)
-                For i = 0 To values.Length - 1
-                    cmd.Parameters.AddWithValue("p" & i, If(values(i), DBNull.Value))
-                Next
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
+        Return GalmelioServices.Db.Scalar(query, values)
     End Function
 
     ''' <summary>A new user; the e-mail is login@escola.example unless given (Nothing for none).</summary>
