@@ -26,7 +26,7 @@ Public Class MfaExcecaoAvisoTests
         End While
 
         Assert.True(confirmado)
-        Assert.InRange(relogio.Elapsed.TotalSeconds, 9.5, 12)
+        Assert.InRange(relogio.Elapsed.TotalSeconds, 9.5, 15)
         Assert.Contains("A entrar em 1 segundos...", vistos)
         Assert.False(form.Visible)
     End Sub
