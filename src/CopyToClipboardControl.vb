@@ -15,9 +15,9 @@ Public Class CopyToClipboardControl
     Private _textToCopy As String = ""
 
     Public Sub SetMenuItemClientAction(ctrl As Control, textToCopy As String)
-        ' Only the latest text is kept, so with several controls a failure shows the most recent
-        ' one.
+        ' A failure shows the text of the control clicked last.
         _textToCopy = textToCopy
+        AddHandler ctrl.Click, Sub() _textToCopy = textToCopy
         ctrl.ClientAction = GetClientAction(textToCopy)
     End Sub
 

@@ -379,10 +379,11 @@ Public Class SetupMFA
     End Sub
 
     Private Shared Function GerarQRCode(uri As String, pixelsPerModule As Integer) As Bitmap
-        Dim qrGenerator As New QRCodeGenerator()
-        Dim qrCodeData As QRCodeData = qrGenerator.CreateQrCode(uri, QRCodeGenerator.ECCLevel.M, False, False)
-        Dim qrCode As New QRCode(qrCodeData)
-        Return qrCode.GetGraphic(pixelsPerModule)
+        Using qrGenerator As New QRCodeGenerator(),
+              qrCodeData As QRCodeData = qrGenerator.CreateQrCode(uri, QRCodeGenerator.ECCLevel.M, False, False),
+              qrCode As New QRCode(qrCodeData)
+            Return qrCode.GetGraphic(pixelsPerModule)
+        End Using
     End Function
 
     Private Shared Function BitmapToByteArray(bitmap As Bitmap) As Byte()

@@ -132,6 +132,15 @@ Public Class SetupMfaTests
         Dim helper = form.Controls.OfType(Of CopyToClipboardControl)().Single()
         Raise(helper, "FireEvent", New BrowserEvent With {.Type = "copyToClipboardResultFailed"})
         Assert.Contains("Copiar Manualmente: ❌ Não foi possível copiar automaticamente." & vbCrLf & vbCrLf & "Secret Key: " & form.SecretKey, Answer())
+
+        ' With several controls, the manual copy shows the text of the one clicked.
+        Dim copia As New CopyToClipboardControl
+        Dim primeiro As New Gizmox.WebGUI.Forms.Button, segundo As New Gizmox.WebGUI.Forms.Button
+        copia.SetMenuItemClientAction(primeiro, "primeiro")
+        copia.SetMenuItemClientAction(segundo, "segundo")
+        Click(primeiro)
+        Raise(copia, "FireEvent", New BrowserEvent With {.Type = "copyToClipboardResultFailed"})
+        Assert.EndsWith("Texto: primeiro", Answer())
     End Sub
 
     <Fact>

@@ -15,6 +15,7 @@ Namespace Gizmox.WebGUI.Forms
     ''' </summary>
     Public Interface Control
         Property ClientAction As RegisteredClientAction
+        Event Click As EventHandler
     End Interface
 
     Public Class Form
@@ -64,6 +65,18 @@ Namespace Gizmox.WebGUI.Forms
 
         Public Property CustomStyle As String
         Public Property ClientAction As RegisteredClientAction Implements Control.ClientAction
+
+        Private Custom Event ControlClick As EventHandler Implements Control.Click
+            AddHandler(value As EventHandler)
+                AddHandler MyBase.Click, value
+            End AddHandler
+            RemoveHandler(value As EventHandler)
+                RemoveHandler MyBase.Click, value
+            End RemoveHandler
+            RaiseEvent(sender As Object, e As EventArgs)
+                OnClick(e)
+            End RaiseEvent
+        End Event
 
         ''' <summary>The browser runs the client action after the click's handlers.</summary>
         Protected Overrides Sub OnClick(e As EventArgs)
