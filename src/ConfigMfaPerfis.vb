@@ -40,7 +40,7 @@ Public Class ConfigMfaPerfis
     End Class
 
     Public Sub New(userNameLog As String, userIp As String)
-        ' ✅ VALIDAÇÃO Lowcode: UserNameLog e UserIp são obrigatórios
+        ' UserNameLog e UserIp são obrigatórios
         If String.IsNullOrWhiteSpace(userNameLog) Then
             ' Blank or whitespace-only values are rejected too. Both values go with every save so
             ' each change is logged against a user and IP.
@@ -57,14 +57,13 @@ Public Class ConfigMfaPerfis
         _userIp = userIp
     End Sub
 
-    ' ✅ PADRÃO LOWCODE-LOGIC: Método Populate(idAplicacao)
     Public Sub Populate(idAplicacao As Integer)
         ' Kept so that the reload after saving and the export both use the same application as the
         ' grid.
         _idAplicacao = idAplicacao
         CarregarPerfis(_idAplicacao)
-        AtualizarCheckboxSelecionarTudo() ' ✅ Atualiza estado da checkbox no início
-        CarregarLogsDecisaoGlobal()        ' ✅ Carrega histórico de decisões globais
+        AtualizarCheckboxSelecionarTudo() ' Atualiza estado da checkbox no início
+        CarregarLogsDecisaoGlobal()        ' Carrega histórico de decisões globais
     End Sub
 
     Private Sub CarregarPerfis(idAplicacao As Integer)
@@ -72,14 +71,14 @@ Public Class ConfigMfaPerfis
             _perfisData.Clear()
             dgvPerfis.Rows.Clear()
 
-            ' ✅ Service Layer - Obter todos os perfis da aplicação
+            ' Service Layer - Obter todos os perfis da aplicação
             Dim perfisDaAplicacao As List(Of GalmelioServices.GLOBAL_.MFA.PerfilInfo) = MfaConfigService.GetAllPerfisDisponiveis(idAplicacao)
 
-            ' ✅ Service Layer - Obter perfis já configurados
+            ' Service Layer - Obter perfis já configurados
             Dim perfisConfigurados As List(Of MfaPerfilObrigatorio) =
                 MfaConfigService.GetAllPerfisConfigurados()
 
-            ' ✅ Combinar informações
+            ' Combinar informações
             For Each perfil As GalmelioServices.GLOBAL_.MFA.PerfilInfo In perfisDaAplicacao
                 ' Verificar se existe na DB como obrigatório
                 Dim configExistente As MfaPerfilObrigatorio =
@@ -96,7 +95,7 @@ Public Class ConfigMfaPerfis
                 ' AllowUserToAddRows is False, so the last row is always the one just added.
                 Dim rowIndex As Integer = dgvPerfis.Rows.Count - 1
 
-                ' ✅ Travar edição na checkbox para perfis "sempre obrigatórios"
+                ' Travar edição na checkbox para perfis "sempre obrigatórios"
                 Dim row As DataGridViewRow = dgvPerfis.Rows(rowIndex)
                 If isSempreObrigatorio Then
                     ' Cells(1) is the MFA column by position. ReadOnly is also the flag that
@@ -145,7 +144,7 @@ Public Class ConfigMfaPerfis
             For Each row As DataGridViewRow In dgvPerfis.Rows
                 If row.IsNewRow Then Continue For
 
-                ' ✅ Obter dados do Tag (sempre consistentes, não dependem da UI)
+                ' Obter dados do Tag (sempre consistentes, não dependem da UI)
                 Dim config As PerfilMfaConfig = TryCast(row.Tag, PerfilMfaConfig)
                 If config Is Nothing Then Continue For
 
@@ -154,12 +153,12 @@ Public Class ConfigMfaPerfis
                 ' An unset cell is saved as not mandatory.
                 Dim isObrigatorio As Boolean = CBool(If(row.Cells(1).Value IsNot Nothing, row.Cells(1).Value, False))
 
-                ' ✅ Perfis "sempre obrigatórios": forçar true independentemente da UI
+                ' Perfis "sempre obrigatórios": forçar true independentemente da UI
                 If IsPerfilSempreObrigatorio(nomePerfil) Then
                     isObrigatorio = True
                 End If
 
-                ' ✅ Service Layer - Gravar configuração via Lowcode-Logic
+                ' Service Layer - Gravar configuração via Lowcode-Logic
                 If idPerfil > 0 Then
                     MfaConfigService.SetPerfilMfaObrigatorio(idPerfil, isObrigatorio, _userNameLog, _userIp)
                 End If
@@ -217,7 +216,7 @@ Public Class ConfigMfaPerfis
                 Return
             End If
 
-            ' ✅ Pré-carregar logins de todos os utilizadores afetados numa única query
+            ' Pré-carregar logins de todos os utilizadores afetados numa única query
             Dim userIds = logs.Select(Function(l) l.FK_Utilizador).ToList()
             ' This is one lookup for all users. Users missing from the map are shown as "?".
             Dim loginsMap = MfaLogService.GetLoginsUtilizadores(userIds)
