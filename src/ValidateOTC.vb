@@ -279,7 +279,7 @@ Partial Public Class ValidateOTC
 
     Private Sub txtCodigo_KeyPress(sender As Object, e As Gizmox.WebGUI.Forms.KeyPressEventArgs) Handles txtCodigo.KeyPress
         ' Permitir apenas números e backspace
-        If Not Char.IsDigit(e.KeyChar) AndAlso e.KeyChar <> ChrW(8) Then
+        If Not Char.IsDigit(e.KeyChar) AndAlso e.KeyChar <> ControlChars.Back Then
             e.Handled = True
         End If
     End Sub
